@@ -116,9 +116,9 @@ Public Class Form1
 
             For Each myRow As DataRow In ds.Tables("Settings").Rows
                 ' Values must follow the grid's column order: name, address, timeout, active,
-                ' alert. The ping loop reads them by index 0 to 4. The defaults 250 and False
-                ' arrive as the strings "250" and "False".
-                dgvServers.Rows.Add(IfNullObj(myRow(0)), IfNullObj(myRow(1)), IfNullObj(myRow(2), 250), IfNullObj(myRow(3), False), IfNullObj(myRow(4), False))
+                ' alert. The ping loop reads them by index 0 to 4. The default 250 arrives as the
+                ' string "250"; active and alert become Booleans, which the check boxes draw.
+                dgvServers.Rows.Add(IfNullObj(myRow(0)), IfNullObj(myRow(1)), IfNullObj(myRow(2), 250), CBool(IfNullObj(myRow(3), False)), CBool(IfNullObj(myRow(4), False)))
             Next
             sr.Close()
             ds.Clear()
@@ -252,6 +252,8 @@ Public Class Form1
                 End If
             End If
         Next i
+        ' Mono's grid does not repaint when a row's colour changes: the new colours are drawn now.
+        dgvServers.Invalidate()
     End Sub
 
     Private Sub DataGridView1_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvServers.RowHeaderMouseClick

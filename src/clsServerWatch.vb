@@ -35,6 +35,8 @@ Public Class clsServerWatch
         Dim TryCount As Integer = 0
         Do
             Success = TryPing(IPAddy, Timeout)
+            ' An address that does not resolve leaves no reply and counts as offline.
+            If reply Is Nothing Then Exit Do
             ' Taken from the shared reply left by the latest TryPing call.
             _milisecondPing = reply.RoundtripTime
 

@@ -27,9 +27,11 @@ Public Class PingExample
         '// Send the Ping... we are making it of the data into our wrapper MTU of 1500 EQ 1500bytes
         Application.DoEvents()
         ' Send blocks for up to Timeout ms; DoEvents on each side lets the form handle pending
-        ' messages.
+        ' messages. It throws for an address that does not resolve, which leaves no reply.
+        reply = Nothing
         reply = pingResponse.Send(IP, Timeout, actualdata, wrapper)
         Application.DoEvents()
+        If reply Is Nothing Then Return False
 
 
         ' Select Case Statement.
