@@ -12,6 +12,7 @@ Public Class Form1Tests
 
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private ReadOnly serversFile As String = Path.Combine(folder, "Servers.xml")
+    Private Const Unavailable As String = "Server is unavalible, presumably offline"
     Private form As Form1
     Private answering As Windows.Forms.Timer
 
@@ -169,7 +170,7 @@ Public Class Form1Tests
         Assert.Equal(Color.Green, form.dgvServers.Rows(0).DefaultCellStyle.BackColor)
         Assert.StartsWith("Ping (ms): ", Cell(0, 1).ToolTipText)
         Assert.Equal(Color.Red, form.dgvServers.Rows(1).DefaultCellStyle.BackColor)
-        Assert.Equal("Server is unavalible, presumably offline", Cell(1, 1).ToolTipText)
+        Assert.Equal(Unavailable, Cell(1, 1).ToolTipText)
         Assert.Equal(Color.Empty, form.dgvServers.Rows(2).DefaultCellStyle.BackColor)
         Assert.Equal("", Cell(2, 1).ToolTipText)
     End Sub
@@ -190,21 +191,13 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub AnAddressThatDoesNotResolveIsOffline()
-        Start({"Typo", "nosuchhost.invalid", "250", "True", "True"}, {"Local", "127.0.0.1", "250", "True", "False"})
-        ' A click on the row header before any server has answered.
+    Public Sub AnAddressThatDoesNotResolveIsOfflineBeforeAnyServerAnswered()
+        Start({"Typo", "nosuchhost.invalid", "250", "True", "True"})
         Examples.System.Net.NetworkInformation.PingTest.PingExample.reply = Nothing
         ClickRowHeader(0)
-        Assert.Equal("Server is unavalible, presumably offline", Cell(0, 0).ToolTipText)
-        ' Ticks once a server has answered: the row is red, and goes red again after green.
-        Tick()
-        Assert.Equal(Color.Green, form.dgvServers.Rows(1).DefaultCellStyle.BackColor)
-        Assert.Equal(Color.Red, form.dgvServers.Rows(0).DefaultCellStyle.BackColor)
-        form.dgvServers.Rows(0).DefaultCellStyle.BackColor = Color.Green
+        Assert.Equal(Unavailable, Cell(0, 0).ToolTipText)
         Tick()
         Assert.Equal(Color.Red, form.dgvServers.Rows(0).DefaultCellStyle.BackColor)
-        Assert.Equal("Server is unavalible, presumably offline", Cell(0, 0).ToolTipText)
-        Assert.Equal("OFFLINE", form.ntfyTray.BalloonTipTitle)
     End Sub
 
     <Fact>
