@@ -114,12 +114,15 @@ Public Class Form1
             Dim ds As New DataSet
             ds.ReadXml(sr) 'Reads the xml content into a dataset.
 
-            For Each myRow As DataRow In ds.Tables("Settings").Rows
-                ' Values must follow the grid's column order: name, address, timeout, active,
-                ' alert. The ping loop reads them by index 0 to 4. The default 250 arrives as the
-                ' string "250"; active and alert become Booleans, which the check boxes draw.
-                dgvServers.Rows.Add(IfNullObj(myRow(0)), IfNullObj(myRow(1)), IfNullObj(myRow(2), 250), CBool(IfNullObj(myRow(3), False)), CBool(IfNullObj(myRow(4), False)))
-            Next
+            ' A file saved from an empty grid holds no Settings table and loads no rows.
+            If ds.Tables.Contains("Settings") Then
+                For Each myRow As DataRow In ds.Tables("Settings").Rows
+                    ' Values must follow the grid's column order: name, address, timeout, active,
+                    ' alert. The ping loop reads them by index 0 to 4. The default 250 arrives as the
+                    ' string "250"; active and alert become Booleans, which the check boxes draw.
+                    dgvServers.Rows.Add(IfNullObj(myRow(0)), IfNullObj(myRow(1)), IfNullObj(myRow(2), 250), CBool(IfNullObj(myRow(3), False)), CBool(IfNullObj(myRow(4), False)))
+                Next
+            End If
             sr.Close()
             ds.Clear()
         End If
@@ -310,6 +313,7 @@ Public Class Form1
                 My.Settings.Item("SettingsFile") = myDialogBox.FileName
                 Select Case MessageBox.Show("Would you like to restart the application with these settings instead?", "Server Watch 4", MessageBoxButtons.YesNo)
                     Case Windows.Forms.DialogResult.Yes
+                        My.Settings.Save()
                         Process.Start(Application.ExecutablePath)
                         ' Closing runs Form1_FormClosing. Saving there writes to the newly chosen
                         ' file, since the setting already points to it.

@@ -257,6 +257,13 @@ Public Class Form1Tests
         form.Close()
         Start()
         Assert.Equal({"Renamed", "127.0.0.1", "250", True, False}, Values(0))
+        ' A grid with no named server is saved as a file with no rows, which loads as an empty grid.
+        form.tmrPINGER.Stop()
+        Cell(0, 0).Value = ""
+        Answer("Yes")
+        form.Close()
+        Start()
+        Assert.Equal(1, form.dgvServers.Rows.Count)
     End Sub
 
     <Fact>
@@ -284,6 +291,11 @@ Public Class Form1Tests
         Answer(other, "No")
         form.btnBrowse.PerformClick()
         Assert.Equal(other, form.txtBrowse.Text)
+        Assert.Equal(other, My.Settings.SettingsFile)
+        ' A restart reads the choice from the store, so it is saved before the new instance starts.
+        Answer(other, "Yes")
+        form.btnBrowse.PerformClick()
+        My.Settings.Reload()
         Assert.Equal(other, My.Settings.SettingsFile)
     End Sub
 

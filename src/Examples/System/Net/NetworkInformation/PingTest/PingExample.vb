@@ -30,6 +30,7 @@ Public Class PingExample
         ' messages. It throws for an address that does not resolve, which leaves no reply.
         reply = Nothing
         reply = pingResponse.Send(IP, Timeout, actualdata, wrapper)
+        pingResponse.Dispose()
         Application.DoEvents()
         If reply Is Nothing Then Return False
 
