@@ -131,7 +131,7 @@ Public Class Form1
         bChanged = False
     End Sub
 
-    Private Sub DataGridView1_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvServers.CellEndEdit
+    Private Sub dgvServers_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvServers.CellEndEdit
         If bChanged = True Then
             ' Val reads only the leading number, so a blank, zero, negative or non-numeric timeout
             ' becomes 180 with a beep. "2.6" rounds to 3 and is kept. The check runs only after
@@ -143,11 +143,11 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub DataGridView1_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles dgvServers.CellValidating
+    Private Sub dgvServers_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles dgvServers.CellValidating
 
     End Sub
 
-    Private Sub DataGridView1_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvServers.CellValueChanged
+    Private Sub dgvServers_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvServers.CellValueChanged
         bChanged = True
     End Sub
 
@@ -155,7 +155,7 @@ Public Class Form1
     ''' The designer already sets these header texts, so a case only matches if a column's header
     ''' still equals its name.
     ''' </summary>
-    Private Sub DataGridView1_ColumnAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewColumnEventArgs) Handles dgvServers.ColumnAdded
+    Private Sub dgvServers_ColumnAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewColumnEventArgs) Handles dgvServers.ColumnAdded
         Dim strColumn As String = e.Column.HeaderText
         Select Case strColumn
             Case "servName"
@@ -259,7 +259,7 @@ Public Class Form1
         dgvServers.Invalidate()
     End Sub
 
-    Private Sub DataGridView1_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvServers.RowHeaderMouseClick
+    Private Sub dgvServers_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvServers.RowHeaderMouseClick
         Dim MyServerWatch As New clsServerWatch
 
         MillisecondPING = MyServerWatch(dgvServers.Rows(e.RowIndex).Cells.Item(1).Value, dgvServers.Rows(e.RowIndex).Cells.Item(2).Value)
@@ -277,7 +277,7 @@ Public Class Form1
         bAllowNavigation = True
     End Sub
 
-    Private Sub webDonate_Navigating1(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs) Handles webDonate.Navigating
+    Private Sub webDonate_Navigating(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs) Handles webDonate.Navigating
         If My.Computer.Network.IsAvailable = False Then
             webDonate.DocumentText = "No internet connection avalible, this program will only work on your local network (IE. 192.168.X.X, 10.0.X.X, etc.)"
         End If
