@@ -45,7 +45,7 @@ Partial Class Form1
         Me.lblDisplayText = New System.Windows.Forms.Label()
         Me.txtDisplayText = New System.Windows.Forms.TextBox()
         Me.btnTestDisplay = New System.Windows.Forms.Button()
-        Me.Label1 = New System.Windows.Forms.Label()
+        Me.lblOnlineDisplay = New System.Windows.Forms.Label()
         Me.txtOnlineDisplay = New System.Windows.Forms.TextBox()
         Me.btnTestOnline = New System.Windows.Forms.Button()
         Me.tbcMain.SuspendLayout()
@@ -139,7 +139,7 @@ Partial Class Form1
         Me.FlowLayoutPanel1.Controls.Add(Me.lblDisplayText)
         Me.FlowLayoutPanel1.Controls.Add(Me.txtDisplayText)
         Me.FlowLayoutPanel1.Controls.Add(Me.btnTestDisplay)
-        Me.FlowLayoutPanel1.Controls.Add(Me.Label1)
+        Me.FlowLayoutPanel1.Controls.Add(Me.lblOnlineDisplay)
         Me.FlowLayoutPanel1.Controls.Add(Me.txtOnlineDisplay)
         Me.FlowLayoutPanel1.Controls.Add(Me.btnTestOnline)
         Me.FlowLayoutPanel1.Dock = System.Windows.Forms.DockStyle.Fill
@@ -239,15 +239,15 @@ Partial Class Form1
         Me.btnTestDisplay.Text = "Test"
         Me.btnTestDisplay.UseVisualStyleBackColor = True
         '
-        'Label1
+        'lblOnlineDisplay
         '
-        Me.Label1.Location = New System.Drawing.Point(3, 99)
-        Me.Label1.Margin = New System.Windows.Forms.Padding(3, 3, 3, 0)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(100, 23)
-        Me.Label1.TabIndex = 6
-        Me.Label1.Text = "Online Message:"
-        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.lblOnlineDisplay.Location = New System.Drawing.Point(3, 99)
+        Me.lblOnlineDisplay.Margin = New System.Windows.Forms.Padding(3, 3, 3, 0)
+        Me.lblOnlineDisplay.Name = "lblOnlineDisplay"
+        Me.lblOnlineDisplay.Size = New System.Drawing.Size(100, 23)
+        Me.lblOnlineDisplay.TabIndex = 6
+        Me.lblOnlineDisplay.Text = "Online Message:"
+        Me.lblOnlineDisplay.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'txtOnlineDisplay
         '
@@ -308,7 +308,7 @@ Partial Class Form1
     Friend WithEvents lblDisplayText As System.Windows.Forms.Label
     Friend WithEvents txtDisplayText As System.Windows.Forms.TextBox
     Friend WithEvents btnTestDisplay As System.Windows.Forms.Button
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblOnlineDisplay As System.Windows.Forms.Label
     Friend WithEvents txtOnlineDisplay As System.Windows.Forms.TextBox
     Friend WithEvents btnTestOnline As System.Windows.Forms.Button
 
