@@ -12,11 +12,9 @@ Public Class Form1
         If bChanged = True Then
             Select Case MessageBox.Show("Would you like to save any changes?", "Server Watch Closing", MessageBoxButtons.YesNoCancel)
                 Case Windows.Forms.DialogResult.Yes
-                    Dim myTable As DataTable = New DataTable
-                    myTable.TableName = "Settings"
                     ' The table name must stay "Settings", since Form1_Load reads
                     ' ds.Tables("Settings").
-                    myTable = DataGridViewToDataTable(Me.dgvServers, "Settings")
+                    Dim myTable As DataTable = DataGridViewToDataTable(Me.dgvServers, "Settings")
                     ' FileMode.Create replaces any existing file at this path.
                     Dim myFileStream = New FileStream(My.Settings.Item("SettingsFile").ToString, FileMode.Create)
                     myTable.WriteXml(myFileStream)
@@ -156,8 +154,7 @@ Public Class Form1
     ''' still equals its name.
     ''' </summary>
     Private Sub dgvServers_ColumnAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewColumnEventArgs) Handles dgvServers.ColumnAdded
-        Dim strColumn As String = e.Column.HeaderText
-        Select Case strColumn
+        Select Case e.Column.HeaderText
             Case "servName"
                 e.Column.HeaderText = "Server Name"
             Case "servAddress"
