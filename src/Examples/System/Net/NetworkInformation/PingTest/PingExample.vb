@@ -12,7 +12,7 @@ Public Class PingExample
     Shared Function TryPing(ByVal IP As String, ByVal Timeout As Integer)
         ' create the ping object
         On Error Resume Next
-        Dim pingResponse As Ping = New Ping
+        Dim pingSender As Ping = New Ping
 
         ' create a wrapper for our actual data
         Dim wrapper As PingOptions = New PingOptions
@@ -29,8 +29,8 @@ Public Class PingExample
         ' Send blocks for up to Timeout ms; DoEvents on each side lets the form handle pending
         ' messages. It throws for an address that does not resolve, which leaves no reply.
         reply = Nothing
-        reply = pingResponse.Send(IP, Timeout, actualdata, wrapper)
-        pingResponse.Dispose()
+        reply = pingSender.Send(IP, Timeout, actualdata, wrapper)
+        pingSender.Dispose()
         Application.DoEvents()
         If reply Is Nothing Then Return False
 
