@@ -190,14 +190,14 @@ Public Class Form1
                         ' A balloon shows only on a red-to-green or green-to-red change. A row's
                         ' first result only sets its color, so nothing is announced at startup.
                         If dgvServers.Rows(i).DefaultCellStyle.BackColor = Color.Red Then
-                            Dim myMessageB As String
+                            Dim myOnlineMessage As String
                             dgvServers.Rows(i).DefaultCellStyle.BackColor = Color.Green
                             If dgvServers.Rows(i).Cells.Item(4).Value = True Then
-                                myMessageB = String.Format(txtOnlineDisplay.Text, dgvServers.Rows(i).Cells.Item(0).Value, dgvServers.Rows(i).Cells.Item(1).Value)
+                                myOnlineMessage = String.Format(txtOnlineDisplay.Text, dgvServers.Rows(i).Cells.Item(0).Value, dgvServers.Rows(i).Cells.Item(1).Value)
                                 With ntfyTray
                                     .BalloonTipIcon = ToolTipIcon.Info
                                     .BalloonTipTitle = "ONLINE"
-                                    .BalloonTipText = myMessageB
+                                    .BalloonTipText = myOnlineMessage
                                     .ShowBalloonTip(3000)
                                 End With
                             End If
@@ -220,14 +220,14 @@ Public Class Form1
                         Next
                     Else
                         If dgvServers.Rows(i).DefaultCellStyle.BackColor = Color.Green Then
-                            Dim myMessageD As String
+                            Dim myOfflineMessage As String
                             dgvServers.Rows(i).DefaultCellStyle.BackColor = Color.Red
                             If dgvServers.Rows(i).Cells.Item(4).Value = True Then
-                                myMessageD = String.Format(txtDisplayText.Text, dgvServers.Rows(i).Cells.Item(0).Value, dgvServers.Rows(i).Cells.Item(1).Value)
+                                myOfflineMessage = String.Format(txtDisplayText.Text, dgvServers.Rows(i).Cells.Item(0).Value, dgvServers.Rows(i).Cells.Item(1).Value)
                                 With ntfyTray
                                     .BalloonTipIcon = ToolTipIcon.Error
                                     .BalloonTipTitle = "OFFLINE"
-                                    .BalloonTipText = myMessageD
+                                    .BalloonTipText = myOfflineMessage
                                     .ShowBalloonTip(3000)
                                 End With
                             End If
